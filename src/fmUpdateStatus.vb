@@ -49,7 +49,7 @@ Public Class fmUpdateStatus
 
         Dim wbClient As New WebClient
 
-        Dim dataStream As Stream = wbClient.OpenRead("http://203.0.113.10/updateMgt/AVLS2006R.xml")
+        Dim dataStream As Stream = wbClient.OpenRead(My.Settings.updateServer + "AVLS2006R.xml")
 
 
         'Opens the update XML file 
@@ -144,7 +144,7 @@ Public Class fmUpdateStatus
                         End If
                         BackgroundWorker1.ReportProgress((filesDownloaded / totalFiles) * 100, "Downloading... " + filePath)
                         Try
-                            My.Computer.Network.DownloadFile("http://203.0.113.10/updateMgt/AVLS2K6/" + Replace(filePath, "\", "/"), Application.StartupPath + "\" + filePath, "", "", True, 100, True)
+                            My.Computer.Network.DownloadFile(My.Settings.updateServer + "AVLS2K6/" + Replace(filePath, "\", "/"), Application.StartupPath + "\" + filePath, "", "", True, 100, True)
                         Catch ex As Exception
                             MsgBox(ex.Message)
                         End Try
@@ -195,7 +195,7 @@ Public Class fmUpdateStatus
         Dim proc As Process
         Dim isAVLSRunning As Boolean
 
-        dataStream = wbClient.OpenRead("http://203.0.113.10/updateMgt/AVLS2006R.xml")
+        dataStream = wbClient.OpenRead(My.Settings.updateServer + "AVLS2006R.xml")
         xmlDoc = New Xml.XmlTextReader(dataStream)
         xmlDoc.XmlResolver = Nothing
 

@@ -24,6 +24,7 @@ Partial Class frmXML
     Friend WithEvents btnBrowse As System.Windows.Forms.Button
     Friend WithEvents lblPath As System.Windows.Forms.Label
     Friend WithEvents FolderBrowserDialog1 As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents Label1 As System.Windows.Forms.Label
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmXML))
         Me.lblStatus = New System.Windows.Forms.Label
@@ -33,6 +34,7 @@ Partial Class frmXML
         Me.btnBrowse = New System.Windows.Forms.Button
         Me.lblPath = New System.Windows.Forms.Label
         Me.FolderBrowserDialog1 = New System.Windows.Forms.FolderBrowserDialog
+        Me.Label1 = New System.Windows.Forms.Label
         Me.SuspendLayout()
         '
         'lblStatus
@@ -106,6 +108,16 @@ Partial Class frmXML
         Me.FolderBrowserDialog1.Description = "Select a directory"
         Me.FolderBrowserDialog1.ShowNewFolderButton = False
         '
+        'Label1
+        '
+        Me.Label1.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label1.ForeColor = System.Drawing.Color.WhiteSmoke
+        Me.Label1.Location = New System.Drawing.Point(8, 76)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(112, 16)
+        Me.Label1.TabIndex = 9
+        Me.Label1.Text = "Check for updates"
+        '
         'frmXML
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
@@ -117,6 +129,7 @@ Partial Class frmXML
         Me.Controls.Add(Me.btnClose)
         Me.Controls.Add(Me.lblStatus)
         Me.Controls.Add(Me.lblPath)
+        Me.Controls.Add(Me.Label1)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
         Me.Name = "frmXML"
         Me.Text = "Save Directory Structure to XML"

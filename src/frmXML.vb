@@ -163,7 +163,7 @@ Public Class frmXML
 
     End Sub
 
-    Private Sub Label1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Label1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label1.Click
         Dim updateInfo As New Hashtable
         MsgBox(fmUpdateStatus.CheckForUpdates(updateInfo))
     End Sub

@@ -55,6 +55,15 @@ Namespace My
                 Me("defPath") = value
             End Set
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://203.0.113.10/updateMgt/")>  _
+        Public ReadOnly Property updateServer() As String
+            Get
+                Return CType(Me("updateServer"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
