@@ -2,11 +2,11 @@
 
 Public Class frmXMLTests
 
-    ' Shows a new frmXML, sets its folder when one is given, and clicks Save to XML.
+    ' Shows a new frmXML, sets its folder, and clicks Save to XML.
     Friend Shared Function SaveToXml(ByVal folder As String) As frmXML
         Dim form As New frmXML()
         form.Show()
-        If folder IsNot Nothing Then form.Controls("txtPath").Text = folder
+        form.Controls("txtPath").Text = folder
         CType(form.Controls("btnSinc"), Button).PerformClick()
         Return form
     End Function
