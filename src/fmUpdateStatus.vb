@@ -86,7 +86,7 @@ Public Class fmUpdateStatus
                         If xmlDoc.Name.Length > 0 Then
                             xmlFile = New IO.FileInfo(Application.StartupPath + "\" + xmlNode + "\" + xmlDoc.GetAttribute("name"))
                             'If the file exists, check the last write time.
-                            If Not xmlFile.Exists OrElse DateDiff(DateInterval.Minute, xmlFile.LastWriteTimeUtc, CDate(xmlDoc.GetAttribute("lastwritetimeutc"))) > 0 Then
+                            If Not xmlFile.Exists OrElse DateDiff(DateInterval.Minute, xmlFile.LastWriteTimeUtc, Date.Parse(xmlDoc.GetAttribute("lastwritetimeutc"), Globalization.CultureInfo.InvariantCulture)) > 0 Then
                                 'hMapCount is a count of how many map files will be updated.
                                 If xmlNode = "\Reports" Then
                                     reportCount += 1
@@ -105,6 +105,8 @@ Public Class fmUpdateStatus
                 beginTagging = True
             End If
         End While
+        xmlDoc.Close()
+        wbClient.Dispose()
 
         Dim filesDownloaded As Short = 0
 
@@ -122,6 +124,7 @@ Public Class fmUpdateStatus
                     If isAVLSRunning Then
                         If MsgBox("The application must be closed to install updates.  Would you like to close the application now?", MsgBoxStyle.YesNo, "Application must be closed") = MsgBoxResult.No Then
                             Application.Exit()
+                            Exit Sub
                         Else
                             For Each proc In procs
                                 'kill the application
@@ -139,20 +142,22 @@ Public Class fmUpdateStatus
 
                 For Each filePath In fileList.Keys
                     If filePath IsNot Nothing Then
-                        If Mid(filePath, 1) = "/" Then
+                        If Mid(filePath, 1, 1) = "/" Then
                             filePath = Mid(filePath, 2)
                         End If
                         BackgroundWorker1.ReportProgress((filesDownloaded / totalFiles) * 100, "Downloading... " + filePath)
                         Try
                             My.Computer.Network.DownloadFile(My.Settings.updateServer + "AVLS2K6/" + Replace(filePath, "\", "/"), Application.StartupPath + "\" + filePath, "", "", True, 100, True)
+                            filesDownloaded += 1
+                            BackgroundWorker1.ReportProgress((filesDownloaded / totalFiles) * 100, filePath + " was successfully written.")
                         Catch ex As Exception
                             MsgBox(ex.Message)
                         End Try
-                        filesDownloaded += 1
-                        BackgroundWorker1.ReportProgress((filesDownloaded / totalFiles) * 100, filePath + " was successfully written.")
                     End If
                 Next
-                e.Result = fileList
+                If filesDownloaded = totalFiles Then
+                    e.Result = fileList
+                End If
             End If
         End If
     End Sub
@@ -164,7 +169,9 @@ Public Class fmUpdateStatus
 
     Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
         ProgressBar1.Value = 100
-        If fileList.Count > 0 Then
+        If e.Error IsNot Nothing Then
+            MsgBox(e.Error.Message)
+        ElseIf e.Result IsNot Nothing Then
             XpLabel1.Text = "Your software is now up to date"
         End If
         Me.Close()
@@ -213,7 +220,7 @@ Public Class fmUpdateStatus
 
                             xmlFile = New IO.FileInfo(Application.StartupPath + "\" + xmlNode + "\" + xmlDoc.GetAttribute("name"))
                             'If the file exists, check the last write time.
-                            If Not xmlFile.Exists OrElse DateDiff(DateInterval.Minute, xmlFile.LastWriteTimeUtc, CDate(xmlDoc.GetAttribute("lastwritetimeutc"))) > 0 Then
+                            If Not xmlFile.Exists OrElse DateDiff(DateInterval.Minute, xmlFile.LastWriteTimeUtc, Date.Parse(xmlDoc.GetAttribute("lastwritetimeutc"), Globalization.CultureInfo.InvariantCulture)) > 0 Then
                                 'hMapCount is a count of how many map files will be updated.
                                 If xmlNode = "\Reports" Then
                                     reportCount += 1
@@ -231,6 +238,8 @@ Public Class fmUpdateStatus
                 beginTagging = True
             End If
         End While
+        xmlDoc.Close()
+        wbClient.Dispose()
 
         Return fileList.Count > 0
 

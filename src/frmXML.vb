@@ -89,7 +89,7 @@ Public Class frmXML
                 f = 12
                 ' The time is UTC but written without any zone marker, month first, with a 24-hour
                 ' clock.
-                oElmtFile.SetAttribute("lastwritetimeutc", Format(oFile.LastWriteTimeUtc, "MM/dd/yyyy HH:mm:ss"))
+                oElmtFile.SetAttribute("lastwritetimeutc", oFile.LastWriteTimeUtc.ToString("MM/dd/yyyy HH:mm:ss", Globalization.CultureInfo.InvariantCulture))
                 f = 13
                 oElmtFile.SetAttribute("bytesSize", CStr(oFile.Length))
 

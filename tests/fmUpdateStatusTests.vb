@@ -89,6 +89,50 @@ Public Class fmUpdateStatusTests
         Assert.IsType(Of FileNotFoundException)(Assert.Single(errors))
     End Sub
 
+    <Fact>
+    Public Sub DecliningToCloseTheRunningApplicationDownloadsNothing()
+        ' A running program with the application's name.
+        Dim program As String = Path.Combine(frmXMLTests.NewFolder(), "TSOrionV5")
+        File.Copy("/bin/sleep", program)
+        Dim running As Process = Process.Start(program, "60")
+        ' A file in one of the updater's folders, then one beside the updater, which needs the application closed.
+        ' The server has neither, so each download tried would show its error.
+        Dim folder As String = frmXMLTests.NewFolder()
+        Dim subfolder As String = Path.GetFileName(Directory.GetDirectories(Application.StartupPath)(0))
+        File.WriteAllText(Path.Combine(Directory.CreateDirectory(Path.Combine(folder, subfolder)).FullName, "new.txt"), "new")
+        File.WriteAllText(Path.Combine(folder, "new.txt"), "new")
+        Publish(folder)
+        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+        Dim shown As New List(Of Form)
+        Try
+            Using form As New fmUpdateStatus()
+                Dim worker As ComponentModel.BackgroundWorker = form.GetType().GetProperty("BackgroundWorker1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form)
+                form.Show()
+                Dim started As Date = Now
+                While worker.IsBusy AndAlso (Now - started).TotalSeconds < 10
+                    Application.DoEvents()
+                    ' Answers each message box: OK to download, No to closing the application.
+                    Try
+                        For Each box As Form In Application.OpenForms
+                            If box IsNot form AndAlso box.Visible AndAlso Not shown.Contains(box) Then
+                                shown.Add(box)
+                                For Each button As Control In box.Controls
+                                    If button.Text = "OK" OrElse button.Text = "No" Then box.BeginInvoke(New MethodInvoker(AddressOf CType(button, Button).PerformClick))
+                                Next
+                            End If
+                        Next
+                    Catch ex As InvalidOperationException
+                        ' The worker opened or closed a box meanwhile; look again.
+                    End Try
+                End While
+                Assert.False(worker.IsBusy)
+            End Using
+        Finally
+            running.Kill()
+        End Try
+        Assert.Equal({"Updates Available", "Application must be closed"}, shown.Select(Function(box) box.Text))
+    End Sub
+
 End Class
 
 Public Class SetBytesTests
