@@ -53,8 +53,8 @@ Public Class fmUpdateStatus
 
 
         'Opens the update XML file 
-        Dim xmlDoc As Xml.XmlTextReader = New Xml.XmlTextReader(dataStream)
-        xmlDoc.XmlResolver = Nothing
+        Dim xmlReader As Xml.XmlTextReader = New Xml.XmlTextReader(dataStream)
+        xmlReader.XmlResolver = Nothing
 
         BackgroundWorker1.ReportProgress(0, "Version information retrieved.")
 
@@ -74,19 +74,19 @@ Public Class fmUpdateStatus
         Dim isAVLSRunning As Boolean
 
         'Loop through the XML file reading in all file and path information.
-        While xmlDoc.Read()
+        While xmlReader.Read()
             If beginTagging Then
-                If xmlDoc.Name = "folder" Then
-                    xmlNode = xmlDoc.GetAttribute("name")
+                If xmlReader.Name = "folder" Then
+                    xmlNode = xmlReader.GetAttribute("name")
                 Else
-                    If xmlDoc.Name = "AppRoot" Then
+                    If xmlReader.Name = "AppRoot" Then
                         Continue While
                     Else
                         'Is there a more recent version of this file on the update server?
-                        If xmlDoc.Name.Length > 0 Then
-                            xmlFile = New IO.FileInfo(Application.StartupPath + "\" + xmlNode + "\" + xmlDoc.GetAttribute("name"))
+                        If xmlReader.Name.Length > 0 Then
+                            xmlFile = New IO.FileInfo(Application.StartupPath + "\" + xmlNode + "\" + xmlReader.GetAttribute("name"))
                             'If the file exists, check the last write time.
-                            If Not xmlFile.Exists OrElse DateDiff(DateInterval.Minute, xmlFile.LastWriteTimeUtc, Date.Parse(xmlDoc.GetAttribute("lastwritetimeutc"), Globalization.CultureInfo.InvariantCulture)) > 0 Then
+                            If Not xmlFile.Exists OrElse DateDiff(DateInterval.Minute, xmlFile.LastWriteTimeUtc, Date.Parse(xmlReader.GetAttribute("lastwritetimeutc"), Globalization.CultureInfo.InvariantCulture)) > 0 Then
                                 'hMapCount is a count of how many map files will be updated.
                                 If xmlNode = "\Reports" Then
                                     reportCount += 1
@@ -94,18 +94,18 @@ Public Class fmUpdateStatus
                                     hMapCount += 1
                                 End If
                                 'mbSize is a total of how large the update files will be.
-                                mbSize += xmlDoc.GetAttribute("bytesSize")
-                                fileList.Add(xmlNode + "\" + xmlDoc.GetAttribute("name"), xmlDoc.GetAttribute("bytesSize"))
+                                mbSize += xmlReader.GetAttribute("bytesSize")
+                                fileList.Add(xmlNode + "\" + xmlReader.GetAttribute("name"), xmlReader.GetAttribute("bytesSize"))
                             End If
-                            Console.WriteLine("fileName:" + xmlNode + "\" + xmlDoc.GetAttribute("name"))
+                            Console.WriteLine("fileName:" + xmlNode + "\" + xmlReader.GetAttribute("name"))
                         End If
                     End If
                 End If
-            ElseIf xmlDoc.Name = "AppRoot" Then
+            ElseIf xmlReader.Name = "AppRoot" Then
                 beginTagging = True
             End If
         End While
-        xmlDoc.Close()
+        xmlReader.Close()
         wbClient.Dispose()
 
         Dim filesDownloaded As Short = 0
@@ -186,7 +186,7 @@ Public Class fmUpdateStatus
         Dim dataStream As Stream
 
         'Opens the update XML file 
-        Dim xmlDoc As Xml.XmlTextReader
+        Dim xmlReader As Xml.XmlTextReader
 
         Dim xmlNode As String = ""
         Dim xmlFile As IO.FileInfo
@@ -203,24 +203,24 @@ Public Class fmUpdateStatus
         Dim isAVLSRunning As Boolean
 
         dataStream = wbClient.OpenRead(My.Settings.updateServer + "AVLS2006R.xml")
-        xmlDoc = New Xml.XmlTextReader(dataStream)
-        xmlDoc.XmlResolver = Nothing
+        xmlReader = New Xml.XmlTextReader(dataStream)
+        xmlReader.XmlResolver = Nothing
 
         'Loop through the XML file reading in all file and path information.
-        While xmlDoc.Read()
+        While xmlReader.Read()
 
             If beginTagging Then
-                If xmlDoc.Name = "folder" Then
-                    xmlNode = xmlDoc.GetAttribute("name")
+                If xmlReader.Name = "folder" Then
+                    xmlNode = xmlReader.GetAttribute("name")
                 Else
-                    If xmlDoc.Name = "AppRoot" Then
+                    If xmlReader.Name = "AppRoot" Then
                         Continue While
                     Else
-                        If xmlDoc.Name.Length > 0 Then
+                        If xmlReader.Name.Length > 0 Then
 
-                            xmlFile = New IO.FileInfo(Application.StartupPath + "\" + xmlNode + "\" + xmlDoc.GetAttribute("name"))
+                            xmlFile = New IO.FileInfo(Application.StartupPath + "\" + xmlNode + "\" + xmlReader.GetAttribute("name"))
                             'If the file exists, check the last write time.
-                            If Not xmlFile.Exists OrElse DateDiff(DateInterval.Minute, xmlFile.LastWriteTimeUtc, Date.Parse(xmlDoc.GetAttribute("lastwritetimeutc"), Globalization.CultureInfo.InvariantCulture)) > 0 Then
+                            If Not xmlFile.Exists OrElse DateDiff(DateInterval.Minute, xmlFile.LastWriteTimeUtc, Date.Parse(xmlReader.GetAttribute("lastwritetimeutc"), Globalization.CultureInfo.InvariantCulture)) > 0 Then
                                 'hMapCount is a count of how many map files will be updated.
                                 If xmlNode = "\Reports" Then
                                     reportCount += 1
@@ -228,17 +228,17 @@ Public Class fmUpdateStatus
                                     hMapCount += 1
                                 End If
                                 'mbSize is a total of how large the update files will be.
-                                mbSize += xmlDoc.GetAttribute("bytesSize")
-                                fileList.Add(xmlNode + "\" + xmlDoc.GetAttribute("name"), xmlDoc.GetAttribute("bytesSize"))
+                                mbSize += xmlReader.GetAttribute("bytesSize")
+                                fileList.Add(xmlNode + "\" + xmlReader.GetAttribute("name"), xmlReader.GetAttribute("bytesSize"))
                             End If
                         End If
                     End If
                 End If
-            ElseIf xmlDoc.Name = "AppRoot" Then
+            ElseIf xmlReader.Name = "AppRoot" Then
                 beginTagging = True
             End If
         End While
-        xmlDoc.Close()
+        xmlReader.Close()
         wbClient.Dispose()
 
         Return fileList.Count > 0
