@@ -58,7 +58,7 @@ Public Class fmUpdateStatus
 
         BackgroundWorker1.ReportProgress(0, "Version information retrieved.")
 
-        Dim xmlNode As String = ""
+        Dim folderName As String = ""
         Dim xmlFile As IO.FileInfo
         Dim beginTagging As Boolean = False
         Dim xmlAttribute As String
@@ -77,27 +77,27 @@ Public Class fmUpdateStatus
         While xmlReader.Read()
             If beginTagging Then
                 If xmlReader.Name = "folder" Then
-                    xmlNode = xmlReader.GetAttribute("name")
+                    folderName = xmlReader.GetAttribute("name")
                 Else
                     If xmlReader.Name = "AppRoot" Then
                         Continue While
                     Else
                         'Is there a more recent version of this file on the update server?
                         If xmlReader.Name.Length > 0 Then
-                            xmlFile = New IO.FileInfo(Application.StartupPath + "\" + xmlNode + "\" + xmlReader.GetAttribute("name"))
+                            xmlFile = New IO.FileInfo(Application.StartupPath + "\" + folderName + "\" + xmlReader.GetAttribute("name"))
                             'If the file exists, check the last write time.
                             If Not xmlFile.Exists OrElse DateDiff(DateInterval.Minute, xmlFile.LastWriteTimeUtc, Date.Parse(xmlReader.GetAttribute("lastwritetimeutc"), Globalization.CultureInfo.InvariantCulture)) > 0 Then
                                 'hMapCount is a count of how many map files will be updated.
-                                If xmlNode = "\Reports" Then
+                                If folderName = "\Reports" Then
                                     reportCount += 1
-                                ElseIf xmlNode Is Nothing Then
+                                ElseIf folderName Is Nothing Then
                                     hMapCount += 1
                                 End If
                                 'mbSize is a total of how large the update files will be.
                                 mbSize += xmlReader.GetAttribute("bytesSize")
-                                fileList.Add(xmlNode + "\" + xmlReader.GetAttribute("name"), xmlReader.GetAttribute("bytesSize"))
+                                fileList.Add(folderName + "\" + xmlReader.GetAttribute("name"), xmlReader.GetAttribute("bytesSize"))
                             End If
-                            Console.WriteLine("fileName:" + xmlNode + "\" + xmlReader.GetAttribute("name"))
+                            Console.WriteLine("fileName:" + folderName + "\" + xmlReader.GetAttribute("name"))
                         End If
                     End If
                 End If
@@ -188,7 +188,7 @@ Public Class fmUpdateStatus
         'Opens the update XML file 
         Dim xmlReader As Xml.XmlTextReader
 
-        Dim xmlNode As String = ""
+        Dim folderName As String = ""
         Dim xmlFile As IO.FileInfo
         'True flage used to begin reading the XML file.
         Dim beginTagging As Boolean = False
@@ -211,25 +211,25 @@ Public Class fmUpdateStatus
 
             If beginTagging Then
                 If xmlReader.Name = "folder" Then
-                    xmlNode = xmlReader.GetAttribute("name")
+                    folderName = xmlReader.GetAttribute("name")
                 Else
                     If xmlReader.Name = "AppRoot" Then
                         Continue While
                     Else
                         If xmlReader.Name.Length > 0 Then
 
-                            xmlFile = New IO.FileInfo(Application.StartupPath + "\" + xmlNode + "\" + xmlReader.GetAttribute("name"))
+                            xmlFile = New IO.FileInfo(Application.StartupPath + "\" + folderName + "\" + xmlReader.GetAttribute("name"))
                             'If the file exists, check the last write time.
                             If Not xmlFile.Exists OrElse DateDiff(DateInterval.Minute, xmlFile.LastWriteTimeUtc, Date.Parse(xmlReader.GetAttribute("lastwritetimeutc"), Globalization.CultureInfo.InvariantCulture)) > 0 Then
                                 'hMapCount is a count of how many map files will be updated.
-                                If xmlNode = "\Reports" Then
+                                If folderName = "\Reports" Then
                                     reportCount += 1
-                                ElseIf xmlNode Is Nothing Then
+                                ElseIf folderName Is Nothing Then
                                     hMapCount += 1
                                 End If
                                 'mbSize is a total of how large the update files will be.
                                 mbSize += xmlReader.GetAttribute("bytesSize")
-                                fileList.Add(xmlNode + "\" + xmlReader.GetAttribute("name"), xmlReader.GetAttribute("bytesSize"))
+                                fileList.Add(folderName + "\" + xmlReader.GetAttribute("name"), xmlReader.GetAttribute("bytesSize"))
                             End If
                         End If
                     End If
