@@ -61,7 +61,6 @@ Public Class fmUpdateStatus
         Dim folderName As String = ""
         Dim xmlFile As IO.FileInfo
         Dim beginTagging As Boolean = False
-        Dim xmlAttribute As String
         Dim mbSize As Double = 0
         Dim hMapCount As Short = 0
         Dim reportCount As Short = 0
@@ -192,15 +191,9 @@ Public Class fmUpdateStatus
         Dim xmlFile As IO.FileInfo
         'True flage used to begin reading the XML file.
         Dim beginTagging As Boolean = False
-        Dim xmlAttribute As String
         Dim mbSize As Double = 0
         Dim hMapCount As Short = 0
         Dim reportCount As Short = 0
-
-        'Variables needed for restarting the application.
-        Dim procs As Process()
-        Dim proc As Process
-        Dim isAVLSRunning As Boolean
 
         dataStream = wbClient.OpenRead(My.Settings.updateServer + "AVLS2006R.xml")
         xmlReader = New Xml.XmlTextReader(dataStream)
